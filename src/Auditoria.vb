@@ -1,0 +1,4 @@
+Namespace SentAuditoria
+    Public Class Auditoria
+    End Class
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Funcion
+    Public Class Funcion
+    End Class
+End Namespace
