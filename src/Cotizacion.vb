@@ -54,14 +54,13 @@ Public Class Cotizacion
                     Return False
                 End If
             Catch ex As Exception
+                Throw
             Finally
-                ' Runs even after the Return, so the reader and connection are released on every
-                ' path.
+                ' Runs even after the Return, so the reader is released on every path.
                 dr.Close()
-                ser.Cerrar(cnn)
             End Try
         Finally
-
+            ser.Cerrar(cnn)
         End Try
     End Function
 
@@ -82,8 +81,11 @@ Public Class Cotizacion
 
         da = New SqlClient.SqlDataAdapter(sql, cnn)
         ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 
@@ -98,8 +100,11 @@ Public Class Cotizacion
         da = New SqlClient.SqlDataAdapter("SELECT * FROM CONPARAMETRO WHERE CODEMPRESA = " & codigo_de_empresa & "",
                                           cnn)
         ds = New DataSet
-        da.Fill(ds)
-        ser.Cerrar(cnn)
+        Try
+            da.Fill(ds)
+        Finally
+            ser.Cerrar(cnn)
+        End Try
         Return ds
     End Function
 End Class
