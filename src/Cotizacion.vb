@@ -37,7 +37,6 @@ Public Class Cotizacion
                                               ByVal codigo_empresa As Integer) As Boolean
         ser = New BD.ABD
         cnn = ser.Abrir
-        sql = ""
         ' One scalar row with column Existe holding the text 'True' or 'False', from the count of
         ' rates for this company, date and currency.
         sql = "select case when (SELECT count(*) as cantidad FROM cotizacion where codempresa = " & codigo_empresa & " and fechamovimiento = @fecha and codmoneda = " & codigo_moneda & ") <= 0  then 'False' when (SELECT count(*) as cantidad FROM cotizacion where codempresa = " & codigo_empresa & " and fechamovimiento = @fecha and codmoneda = " & codigo_moneda & ") > 0  then 'True' end as Existe "
@@ -67,10 +66,7 @@ Public Class Cotizacion
 
 
     Public Function CargarCotizacion(ByVal codigo_empresa As Integer, ByVal codigo_moneda As Integer, ByVal canDecimales As Integer) As DataSet
-        cnn = New SqlClient.SqlConnection
-        da = New SqlClient.SqlDataAdapter
         cnn = ser.Abrir
-        sql = ""
         ' Style 103 gives dd/mm/yyyy. STR pads to 10 characters, so 7350.5 with 2 decimals becomes
         ' "   7350.50". Sorting uses the date value, not this text.
         sql =
@@ -93,10 +89,8 @@ Public Class Cotizacion
     ''' Returns every parameter row for the company, or an empty table when none exist.
     ''' </summary>
     Function DsRecuperarRegistro(ByVal codigo_de_empresa As Long) As DataSet
-        cnn = New SqlClient.SqlConnection
         cnn = ser.Abrir
 
-        da = New SqlClient.SqlDataAdapter
         da = New SqlClient.SqlDataAdapter("SELECT * FROM CONPARAMETRO WHERE CODEMPRESA = " & codigo_de_empresa & "",
                                           cnn)
         ds = New DataSet

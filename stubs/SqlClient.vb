@@ -3,9 +3,6 @@ Namespace System.Data.SqlClient
     Public Class SqlConnection
         Inherits SqliteConnection
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal cadena As String)
             MyBase.New(cadena)
         End Sub
@@ -59,9 +56,6 @@ Namespace System.Data.SqlClient
 
     Public Class SqlDataAdapter
         Inherits Common.DbDataAdapter
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(ByVal sql As String, ByVal cnn As SqlConnection)
             SelectCommand = New SqlCommand(sql, cnn)
