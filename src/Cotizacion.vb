@@ -52,8 +52,6 @@ Public Class Cotizacion
                 Else
                     Return False
                 End If
-            Catch ex As Exception
-                Throw
             Finally
                 ' Runs even after the Return, so the reader is released on every path.
                 dr.Close()
