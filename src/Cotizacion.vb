@@ -89,7 +89,7 @@ Public Class Cotizacion
     Function DsRecuperarRegistro(ByVal codigo_de_empresa As Long) As DataSet
         cnn = ser.Abrir
 
-        da = New SqlClient.SqlDataAdapter("SELECT * FROM CONPARAMETRO WHERE CODEMPRESA = " & codigo_de_empresa & "",
+        da = New SqlClient.SqlDataAdapter("SELECT * FROM CONPARAMETRO WHERE CODEMPRESA = " & codigo_de_empresa,
                                           cnn)
         ds = New DataSet
         Try
